@@ -1,0 +1,27 @@
+Public Class WebForm1
+    Inherits System.Web.UI.Page
+
+#Region " Código generado por el Diseñador de Web Forms "
+
+    'El Diseñador de Web Forms requiere la siguiente declaración del marcador de posición.
+    Private designerPlaceholderDeclaration As System.Object
+
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+
+    End Sub
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Init
+        'CODEGEN: el Diseñador de Web Forms requiere esta llamada de método
+        'No la modifique con el editor de código.
+        InitializeComponent()
+    End Sub
+
+#End Region
+
+    ''' <summary>
+    ''' Empty, so the page renders only its markup and reads no data.
+    ''' </summary>
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    End Sub
+
+End Class
