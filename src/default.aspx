@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="DBViewPrensa._default" %>
 <html>
-<head><title>Acreditaciones de prensa</title></head>
+<head><meta http-equiv="Content-Type" content="text/html; charset=utf-8" /><title>Acreditaciones de prensa</title></head>
 <body>
 <form id="Form1" method="post" runat="server">
 <asp:Image id="Image1" runat="server" ImageUrl="http://www.evlarix.example/comercioexterior/images_ce/expocomex.jpg" />

@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="DBViewPrensa.detalle_totales" %>
 <%@ Register TagPrefix="prensa" Namespace="DBViewPrensa" Assembly="DBViewPrensa" %>
 <html>
-<head><title>Detalle de acreditaciones de prensa</title></head>
+<head><meta http-equiv="Content-Type" content="text/html; charset=utf-8" /><title>Detalle de acreditaciones de prensa</title></head>
 <body>
 <form id="Form1" method="post" runat="server">
 <asp:Image id="imgExpo" runat="server" /><br />
