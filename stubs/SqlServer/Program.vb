@@ -42,7 +42,8 @@ Module Program
             m = Regex.Match(lote, "^\s*CREATE\s+PROC(EDURE)?\s+(\w+)\s+AS\s(.*)$", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             If m.Success Then procedimientos(catalogo & "." & m.Groups(2).Value) = m.Groups(3).Value : Continue For
             m = Regex.Match(lote, "^\s*(EXEC(UTE)?\s+)?(\w+)\s*;?\s*$", RegexOptions.IgnoreCase)
-            If m.Success AndAlso procedimientos.ContainsKey(catalogo & "." & m.Groups(3).Value) Then lote = procedimientos(catalogo & "." & m.Groups(3).Value)
+            Dim cuerpo As String = Nothing
+            If m.Success AndAlso procedimientos.TryGetValue(catalogo & "." & m.Groups(3).Value, cuerpo) Then lote = cuerpo
             If lote.Trim = "" Then Continue For
             Using cmd = cn.CreateCommand()
                 ' T-SQL une cadenas con +, SQLite con ||: un + junto a un literal de cadena pasa a ser ||.
