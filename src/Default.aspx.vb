@@ -22,7 +22,7 @@ Public Class _default
     ''' result throws on Rows(0). Fill opens and closes the connection itself.
     ''' </summary>
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim strConexion As String = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=evlarix;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+        Dim strConexion As String = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=evlarix;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
         Dim sqlConexion As New System.Data.SqlClient.SqlConnection(strConexion)
         Dim dsVisitantes As New System.Data.DataSet
         Dim daVisitantes As New System.Data.SqlClient.SqlDataAdapter("spTotalesAcreditacionPrensa", sqlConexion)

@@ -41,7 +41,7 @@ Public Class detalle_totales
         ' the connection string unset, so the first fill fails.
         Select Case Session("expo")
             Case "CE"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=evlarix;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=evlarix;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#0999BE")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#0999BE")
@@ -49,7 +49,7 @@ Public Class detalle_totales
                 LinkButton2.ForeColor = Drawing.Color.FromName("#0999BE")
                 imgExpo.ImageUrl = "http://www.evlarix.example/comercioexterior/images_ce/expocomex.jpg"
             Case "SG"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=aolsg2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=aolsg2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#C70170")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#C70170")
@@ -57,7 +57,7 @@ Public Class detalle_totales
                 LinkButton2.ForeColor = Drawing.Color.FromName("#C70170")
                 imgExpo.ImageUrl = "http://www.evlarix.example/exposign/images_sg/logo.sign.vertical.jpg"
             Case "LK"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=aollk2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=aollk2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#FF5900")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#FF5900")
@@ -65,7 +65,7 @@ Public Class detalle_totales
                 LinkButton2.ForeColor = Drawing.Color.FromName("#FF5900")
                 imgExpo.ImageUrl = "http://www.evlarix.example/Logistik/imglogistik/lk_logo.gif"
             Case "MT"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=aolmt2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=aolmt2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#FE0000")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#FE0000")
@@ -73,7 +73,7 @@ Public Class detalle_totales
                 LinkButton2.ForeColor = Drawing.Color.FromName("#FE0000")
                 imgExpo.ImageUrl = "http://www.evlarix.example/manutencion/images_mt/logo.jpg"
             Case "MD"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=aolmd2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=aolmd2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#5F942A")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#5F942A")
@@ -81,7 +81,7 @@ Public Class detalle_totales
                 LinkButton2.ForeColor = Drawing.Color.FromName("#5F942A")
                 imgExpo.ImageUrl = "http://www.evlarix.example/fiestatp/imgfiesta/logo%20MDT-06.jpg"
             Case "EU"
-                connection_string = "Persist Security Info=False;User ID=sa;PASSWORD=YOUR_PASSWORD;Initial Catalog=aoleu2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
+                connection_string = "Persist Security Info=False;User ID=" & ConfigurationManager.AppSettings("UsuarioSQL") & ";PASSWORD=" & ConfigurationManager.AppSettings("ClaveSQL") & ";Initial Catalog=aoleu2006;Data Source=" & ConfigurationManager.AppSettings("ServidorSQL")
                 dg1.HeaderStyle.BackColor = Drawing.Color.FromName("#AD1117")
                 dg1.HeaderStyle.ForeColor = Drawing.Color.White
                 lbBuscar.ForeColor = Drawing.Color.FromName("#AD1117")
@@ -103,7 +103,7 @@ Public Class detalle_totales
 
     ''' <summary>
     ''' Exports every row, not just the visible page, from the session copy as an HTML table sent
-    ''' with the Excel content type. If the session has expired, ds is Nothing and this throws.
+    ''' with the Excel content type. Page_Load has already fetched it again if the session expired.
     ''' </summary>
     Protected Sub ExportarAExcel(ByVal sender As Object, ByVal e As System.EventArgs)
         'REALIZO UNA COPIA DEL DATAGRID, PERO SIN PAGINAR PARA 
@@ -151,11 +151,12 @@ Public Class detalle_totales
 
     ''' <summary>
     ''' True fetches from the stored procedure and replaces the session copy, without applying a
-    ''' saved sort. False reuses the session copy with the saved sort.
+    ''' saved sort. False reuses the session copy with the saved sort, or fetches as True does when
+    ''' the session has expired.
     ''' </summary>
     Private Sub BindearGrilla(ByVal bEsPrimeraPagina As Boolean)
         Dim ds As New DataSet
-        If bEsPrimeraPagina Then 'Trae de la base y almacena en EL OBJETO SESSION
+        If bEsPrimeraPagina OrElse Session("dsVisitantes") Is Nothing Then 'Trae de la base y almacena en EL OBJETO SESSION
             ' Fill opens and closes cn itself when it is closed.
             Dim da As New System.Data.SqlClient.SqlDataAdapter("spGrillaVisitantesPrensa", cn)
             da.Fill(ds)

@@ -27,9 +27,12 @@ Public Class SitioTests
     <Fact>
     Public Sub PaginarMuestraLaSegundaPagina()
         n.Abrir("detalle_totales.aspx?expo=CE")
+        Dim sinSesion As New Navegador With {.Html = n.Html} ' la misma página cuando su sesión ya venció
         n.Click(n.Link("&gt;"))
         Assert.Equal({"TN", "Télam"}, n.Filas())
         Assert.Equal("12", n.Etiqueta("lblCantidadAcreditados"))
+        sinSesion.Click(sinSesion.Link("&gt;"))
+        Assert.Equal({"TN", "Télam"}, sinSesion.Filas())
     End Sub
 
     <Fact>
