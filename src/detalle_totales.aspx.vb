@@ -109,8 +109,7 @@ Public Class detalle_totales
         'REALIZO UNA COPIA DEL DATAGRID, PERO SIN PAGINAR PARA 
         'LLEVAR TODOS LOS DATOS AL EXCEL
         Dim dataGridParaExportar As New DataGrid
-        Dim ds As New DataSet
-        ds = Session("dsVisitantes")
+        Dim ds As DataSet = Session("dsVisitantes")
         dataGridParaExportar.DataSource = ds.Tables(0)
         dataGridParaExportar.DataBind()
 
@@ -142,8 +141,6 @@ Public Class detalle_totales
     ''' not reset.
     ''' </summary>
     Sub OrdenarGrilla(ByVal [source] As Object, ByVal e As DataGridSortCommandEventArgs)
-        Dim ds As New DataSet
-        ds = Session("dsVisitantes") 're-Assign the DataSet to the DataGrid
         Session("SortExpression") = e.SortExpression 'la columna por la que se ordena
         ' Sort the default view of the dataset and rebind to the DataGrid
         BindearGrilla(False)
